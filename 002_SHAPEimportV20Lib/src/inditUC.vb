@@ -276,7 +276,7 @@ Public Class inditUC
 
         Password.phprequestki()
 
-        ' Same pattern with pal6 and UCblockReplaceOK.
+        ' Same pattern with pal6 and UCblockCsereMadat.
         Dim sPalnev As String = "Blokk csere"
         Dim okdialog As String = "NEM"
 
@@ -287,7 +287,7 @@ Public Class inditUC
             pal6.Visible = True
         End If
         If okdialog = "OK" Then
-            uc6 = New UCblockReplaceOK
+            uc6 = New UCblockCsereMadat
             pal6 = New Windows.PaletteSet(sPalnev)
             pal6.Style = (PaletteSetStyles.NameEditable Or
                 PaletteSetStyles.ShowCloseButton Or
