@@ -587,7 +587,7 @@ kihagyass:
                                 If isparam = 3 Then
                                     ' A point row whose first value column is "0000" supplies in
                                     ' column 8 the block name used when no value gives one.
-                                    If obj(ertekoszlop, i) = "0000" Then
+                                    If obj(ertekoszlop, i) = "0000" And iksize = "ISMERETLEN" Then
                                         iksize = obj(ertekoszlop + 2, i)
                                     End If
                                 End If

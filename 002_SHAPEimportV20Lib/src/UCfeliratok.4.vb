@@ -256,7 +256,7 @@ Partial Public Class UCfeliratok
                                 If TMEZOALL = 3 Then
                                     ' A "0000" value group sets this record's default block. A
                                     ' non-empty block column in a matched group overrides it.
-                                    If csv(CSV_leirat_oszlop, sor) = "0000" Then BLOKKNEV = csv(CSV_leirat_oszlop + 2, sor)
+                                    If csv(CSV_leirat_oszlop, sor) = "0000" And BLOKKNEV = "ISMERETLEN" Then BLOKKNEV = csv(CSV_leirat_oszlop + 2, sor)
                                 End If
 
                                 Shapekiir = ShapeField.Value.ToString

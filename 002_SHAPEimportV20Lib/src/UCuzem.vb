@@ -613,7 +613,7 @@ Public Class UCuzem
                                     ' In point mode a row whose column 6 is "0000" names the
                                     ' default block in column 8. A later matching code with a
                                     ' non-empty block name overrides it.
-                                    If alldat(olap_mezo, i2) = "0000" Then
+                                    If alldat(olap_mezo, i2) = "0000" And eszloktur = "ISMERETLEN" Then
                                         eszloktur = alldat(olap_mezo + 2, i2)
                                     End If
                                 End If
