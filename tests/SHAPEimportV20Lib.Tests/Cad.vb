@@ -34,8 +34,10 @@ Friend Module Cad
         Return window
     End Function
 
-    ''' <summary>Opens a new, empty drawing in its own folder, as the host program does.</summary>
+    ''' <summary>Opens a new, empty drawing in its own folder, as the host program does; the
+    ''' palettes of earlier drawings are closed.</summary>
     Friend Function NewDrawing() As GcadDocument
+        ui.Invoke(Sub() Application.OpenForms.OfType(Of GrxCAD.Windows.PaletteSet).ToList().ForEach(Sub(p) p.Close()))
         Dim folder = Path.Combine(Path.GetTempPath(), "rajz" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim app As New GcadApplication(Path.Combine(folder, "rajz.dwg"))
