@@ -568,16 +568,6 @@ Namespace GcadVbaLib
             Me.document = document
         End Sub
 
-        Public ReadOnly Property Count As Integer
-            Get
-                Return entities.Count
-            End Get
-        End Property
-
-        Public Function Item(Index As Integer) As GcadObject
-            Return entities(Index)
-        End Function
-
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return entities.ToList().GetEnumerator()
         End Function
@@ -726,7 +716,6 @@ Namespace GcadVbaLib
 
     Public Class GcadBlock
         Public Property Name As String
-        Public Property Origin As Object
     End Class
 
     Public Class GcadBlocks
@@ -742,7 +731,7 @@ Namespace GcadVbaLib
         Public Function Add(InsertionPoint As Object, Name As String) As GcadBlock
             Dim block = Find(Name)
             If block Is Nothing Then
-                block = New GcadBlock With {.Name = Name, .Origin = InsertionPoint}
+                block = New GcadBlock With {.Name = Name}
                 items.Add(block)
             End If
             Return block
@@ -833,10 +822,6 @@ Namespace GcadVbaLib
 
         Public Sub Delete() Implements IGcadSelectionSet.Delete
             document.SelectionSets.Remove(Me)
-        End Sub
-
-        Public Sub Clear()
-            picked.Clear()
         End Sub
 
         Private Sub Take(candidates As IEnumerable(Of GcadObject), filterType As Object, filterData As Object)

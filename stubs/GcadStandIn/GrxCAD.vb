@@ -47,9 +47,6 @@ Namespace GrxCAD.DatabaseServices
     Public Class Transaction
         Implements IDisposable
 
-        Public Sub Commit()
-        End Sub
-
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class
@@ -81,7 +78,6 @@ Namespace GrxCAD.EditorInput
 
     Public Enum PromptStatus
         [Error] = -5002
-        Cancel = -5002
         OK = 5100
     End Enum
 

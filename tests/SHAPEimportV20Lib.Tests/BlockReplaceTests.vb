@@ -4,7 +4,7 @@ Imports GcadVbaLib
 Public Class BlockReplaceTests
 
     Private Shared Function Insert(drawing As GcadDocument, name As String, meta As String) As GcadBlockReference
-        Dim block = drawing.ModelSpace.InsertBlock(New Double() {drawing.ModelSpace.Count, 5, 0}, name, 2, 3, 1, 0.5)
+        Dim block = drawing.ModelSpace.InsertBlock(New Double() {drawing.ModelSpace.Cast(Of Object).Count(), 5, 0}, name, 2, 3, 1, 0.5)
         block.Layer = "VE2_" & name
         Dim writer As New UCblockCsereMadat
         writer.ObjSetXData(block, "EKOZMU_META", meta)
