@@ -53,12 +53,23 @@ Namespace ArcShapeFileDLL
             End Get
         End Property
 
-        ''' <summary>Opens the file and positions on its first record.</summary>
+        ''' <summary>Opens the file and positions on its first record. A file that names no code page
+        ''' (no .cpg beside it, no language byte in its DBF header) is read as ISO-8859-2, like the
+        ''' plug-in's own tables; a code page that the file names wins.</summary>
         Public Sub OpenShape(path As String, Optional mode As eNew = eNew.ReadMode)
             Dispose()
-            reader = Shapefile.OpenRead(path)
+            Dim options As New ShapefileReaderOptions
+            If Not IO.File.Exists(IO.Path.ChangeExtension(path, ".cpg")) AndAlso LanguageByte(path) = 0 Then options.Encoding = Text.Encoding.GetEncoding("ISO-8859-2")
+            reader = Shapefile.OpenRead(path, options)
             MoveNext()
         End Sub
+
+        Private Shared Function LanguageByte(path As String) As Integer
+            Using dbf = IO.File.OpenRead(IO.Path.ChangeExtension(path, ".dbf"))
+                dbf.Position = 29
+                Return dbf.ReadByte()
+            End Using
+        End Function
 
         ''' <summary>Reads the next record's fields and vertices; past the last record they are empty.</summary>
         Public Sub MoveNext()

@@ -60,7 +60,10 @@ Public Class ImportTests
         drawing.Blocks.Add(New Double() {0, 0, 0}, "AKNA")
         Dim folder = NewFolder()
         Shapefile.WriteAllFeatures({Record(Line(0, 0, 100, 0, 100, 50), "KEZDOMAG", 101.5, "VEGMAG", 99.25, "HOSSZ", 150.0,
-            "ANYAG", "AC", "MERET", "D110", "TULAJ", "Magyar Állam", "UZEMELT", "Vízmű Zrt", "ADATNEV", "ivóvíz")}, Path.Combine(folder, "terkep_VE1.shp"))
+            "ANYAG", "AC", "MERET", "D110", "TULAJ", "Magyar Állam", "UZEMELT", "Vízmű Zrt", "ADATNEV", "ivóvíz")}, Path.Combine(folder, "terkep_VE1.shp"),
+            encoding:=Text.Encoding.GetEncoding("ISO-8859-2"))
+        ' As another tool writes it: Latin-2 text, no .cpg and no language byte. The others name UTF-8 in their .cpg.
+        File.Delete(Path.Combine(folder, "terkep_VE1.cpg"))
         Shapefile.WriteAllFeatures({Record(Factory.CreatePoint(New Coordinate(10, 20)), "TIPUS", "T", "TULAJ", "Állam"),
             Record(Factory.CreatePoint(New Coordinate(30, 40)), "TIPUS", "H", "TULAJ", "Állam"),
             Record(Factory.CreatePoint(New Coordinate(50, 60)), "TIPUS", "X", "TULAJ", "Állam")}, Path.Combine(folder, "terkep_VE2.shp"))
@@ -90,6 +93,7 @@ Public Class ImportTests
         Assert.Equal({"VE2_Ivóvízszerelvény_tolózár", "VE2_Ivóvízszerelvény_X"}, blocks.Select(Function(b) b.Layer))
         Assert.Equal(New Double() {10, 20, 0}, blocks(0).InsertionPoint)
         Assert.Equal("szerelvény típusa;tolózár;", XData(blocks(0), "EKOZMU_T"))
+        Assert.Equal("tulajdonos neve;Állam;", XData(blocks(0), "EKOZMU_META"))
         Dim missingBlock = Assert.Single(Entities(Of GcadPoint)(drawing))
         Assert.Equal(New Double() {30, 40, 0}, missingBlock.Coordinates)
         Assert.Equal("VE2_Ivóvízszerelvény_tűzcsap", missingBlock.Layer)
