@@ -12,6 +12,9 @@ Public Class MapImageTests
         dialog.LabelGETP_0.Text = "650000.5"
         dialog.LabelGETP_1.Text = "240000"
         dialog.LabelKepszorzo.Text = "263"
+        ' At the screen's top-left the whole 640x640 capture square lies on the Xvfb screen.
+        dialog.StartPosition = FormStartPosition.Manual
+        dialog.Location = Point.Empty
         dialog.Show()
         Return dialog
     End Function
