@@ -22,15 +22,23 @@ Friend Module Cad
         GcadStandIn.HardwareDescription.WriteWhereMissing()
         Dim ready As New ManualResetEvent(False)
         Dim window As Form = Nothing
+        Dim failure As Exception = Nothing
+        ' The test host swallows a thread's unhandled exception, so a window that cannot be made
+        ' (no X display) is handed to the waiting thread instead of leaving it waiting for ever.
         Dim thread As New Thread(Sub()
-                                     window = New Form
-                                     Dim handle = window.Handle
+                                     Try
+                                         window = New Form
+                                         Dim handle = window.Handle
+                                     Catch ex As Exception
+                                         failure = ex
+                                     End Try
                                      ready.Set()
-                                     Application.Run()
+                                     If failure Is Nothing Then Application.Run()
                                  End Sub) With {.IsBackground = True}
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
         ready.WaitOne()
+        If failure IsNot Nothing Then Throw New TargetInvocationException(failure)
         Return window
     End Function
 
