@@ -17,9 +17,15 @@ Friend Module Cad
     ''' <summary>The other modal dialogs that were shown, closed but not disposed.</summary>
     Friend ReadOnly Dialogs As New List(Of Form)
 
+    ' Xvfb resets whenever its last client leaves, and Mono's GDI+ opens and closes one connection
+    ' just before Windows Forms opens its own, which a reset then refuses ("Could not open
+    ' display"); a connection held for the whole run keeps the server from resetting.
+    Private Declare Function XOpenDisplay Lib "libX11" (name As IntPtr) As IntPtr
+
     Private Function StartUi() As Form
         Directory.SetCurrentDirectory("/")
         GcadStandIn.HardwareDescription.WriteWhereMissing()
+        XOpenDisplay(IntPtr.Zero)
         Dim ready As New ManualResetEvent(False)
         Dim window As Form = Nothing
         Dim failure As Exception = Nothing
