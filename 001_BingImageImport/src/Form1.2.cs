@@ -38,17 +38,19 @@ namespace BingImageImport
                 return bytesjpgNET_DOCURet;
             }
 
+            FileStream fs = null;
             try
             {
                 var webStream = szerverValasz.GetResponseStream();
                 var binReader = new BinaryReader(webStream);
 
-                // Reads at most 1,500,000 bytes; a larger picture would be saved cut off without
-                // any error.
-                byte[] baDataBuffer = binReader.ReadBytes(1500000);
+                // Reads the whole picture, however large.
+                var kep = new MemoryStream();
+                binReader.BaseStream.CopyTo(kep);
+                byte[] baDataBuffer = kep.ToArray();
                 binReader.Close();
                 // FileMode.Create overwrites an existing file of the same name.
-                var fs = new FileStream(konyvtarDOC + kepnev, FileMode.Create);
+                fs = new FileStream(konyvtarDOC + kepnev, FileMode.Create);
                 var binwriter = new BinaryWriter(fs);
                 binwriter.Write(baDataBuffer);
                 fs.Close();
@@ -60,6 +62,11 @@ namespace BingImageImport
             {
                 valasz = "NEM";
                 return bytesjpgNET_DOCURet;
+            }
+            finally
+            {
+                szerverValasz.Close();
+                fs?.Dispose();
             }
 
             bytesjpgNET_DOCURet = valasz;
@@ -88,14 +95,17 @@ namespace BingImageImport
                 return bytesjpgNETRet;
             }
 
+            FileStream fs = null;
             try
             {
                 var webStream = szerverValasz.GetResponseStream();
                 var binReader = new BinaryReader(webStream);
 
-                byte[] baDataBuffer = binReader.ReadBytes(1500000);
+                var kep = new MemoryStream();
+                binReader.BaseStream.CopyTo(kep);
+                byte[] baDataBuffer = kep.ToArray();
                 binReader.Close();
-                var fs = new FileStream(konyvtar + kepnev, FileMode.Create);
+                fs = new FileStream(konyvtar + kepnev, FileMode.Create);
                 var binwriter = new BinaryWriter(fs);
                 binwriter.Write(baDataBuffer);
                 fs.Close();
@@ -108,6 +118,11 @@ namespace BingImageImport
                 // Unlike the fallback, a save failure here returns "NEM" so the caller can retry
                 // elsewhere.
                 valasz = "NEM";
+            }
+            finally
+            {
+                szerverValasz.Close();
+                fs?.Dispose();
             }
 
             bytesjpgNETRet = valasz;

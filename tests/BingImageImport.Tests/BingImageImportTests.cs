@@ -1,6 +1,7 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
@@ -17,7 +18,8 @@ namespace BingImageImport.Tests
     /// </summary>
     public class DownloadTests
     {
-        private static readonly byte[] Picture = { 0x89, 0x50, 0x4E, 0x47, 1, 2, 3, 4, 5, 250, 0, 7 };
+        // Larger than 1.5 MB, so a picture cut off at any such size shows.
+        private static readonly byte[] Picture = Enumerable.Range(0, 1600000).Select(i => (byte)(i * 7 % 251)).ToArray();
 
         /// <summary>Serves Picture over HTTP on a free loopback port, to as many requests as
         /// asked; returns the URL.</summary>
