@@ -651,10 +651,13 @@ kihagyass:
 
                     j = 0
                     poly = New Double(0) {}
-                    ' All parts are concatenated into one flat x,y array, so a multi-part shape
-                    ' becomes a single polyline joining the end of one part to the start of the
-                    ' next. Parts are numbered from 1.
+                    ' Each part of a line becomes its own polyline; a point takes its first
+                    ' vertex. Parts are numbered from 1.
                     For part As Integer = 1 To .Parts.Count
+                        If isparam = 2 Then
+                            j = 0
+                            poly = New Double(0) {}
+                        End If
                         For vertex As Integer = .Parts(part).Begins To .Parts(part).Ends
                             ' The array grows by one x,y pair per vertex; after n vertices it
                             ' holds 2n items.
@@ -663,17 +666,17 @@ kihagyass:
                             poly(j + 1) = .Vertices(vertex).Y_Cord
                             j = j + 2
                         Next
+                        If isparam = 2 Then
+                            GcadLwp = GcadDoc.ModelSpace.AddLightWeightPolyline(poly)
+                            GcadLwp.Layer = shpfilename2
+                            XXdta3 = xdatamake(adatok)
+                            ' EKOZMU_T holds the translated attributes and EKOZMU_META the
+                            ' metadata, each as one "name;value;" string.
+                            ObjSetXData(GcadLwp, "EKOZMU_T", XXdta3)
+                            XXdta3 = xdatamake(adatok2)
+                            ObjSetXData(GcadLwp, "EKOZMU_META", XXdta3)
+                        End If
                     Next
-                    If isparam = 2 Then
-                        GcadLwp = GcadDoc.ModelSpace.AddLightWeightPolyline(poly)
-                        GcadLwp.Layer = shpfilename2
-                        XXdta3 = xdatamake(adatok)
-                        ' EKOZMU_T holds the translated attributes and EKOZMU_META the metadata,
-                        ' each as one "name;value;" string.
-                        ObjSetXData(GcadLwp, "EKOZMU_T", XXdta3)
-                        XXdta3 = xdatamake(adatok2)
-                        ObjSetXData(GcadLwp, "EKOZMU_META", XXdta3)
-                    End If
                     If isparam = 3 Then
 
                         ' A failed insert skips only this record.

@@ -304,8 +304,8 @@ Public Class UCblockCsereMadat
         Dim cserelendoMennyisegbeIndex As Integer
         Dim cserbenIndex As Integer
         Dim kivantjel As String
-        ' A key list with fewer than two entries is treated as a drawing without keys.
-        If ComboBox1.Items.Count < 2 Then
+        ' An empty key list means a drawing without keys.
+        If ComboBox1.Items.Count < 1 Then
             MsgBox("Nem tartalmaz e-közmű jelkulcsot a rajz !!!")
             Exit Sub
         End If
@@ -323,7 +323,8 @@ Public Class UCblockCsereMadat
                 retattDATA = xdvisszaMETA(blokk)
                 If Not retattDATA = "" Then
                     tmpszoveg = retattDATA.Split(";")
-                    For ios = 0 To tmpszoveg.length - 1 Step 2
+                    ' A key needs its value after it, so a last element without one is not read.
+                    For ios = 0 To tmpszoveg.length - 2 Step 2
                         If tmpszoveg(ios) = kivantjel Then
                             regvan = "NEM"
                             For ios2 = 0 To cserelendoMennyisegbeIndex
@@ -428,7 +429,7 @@ Public Class UCblockCsereMadat
         globvan = "NEM"
         'ha nincs válaszható blokk
 
-        If ComboBox1.Items.Count < 2 Then
+        If ComboBox1.Items.Count < 1 Then
             MsgBox("Nem tartalmaz e-közmű jelkulcsot a rajz !!!")
             Exit Sub
         End If
@@ -459,6 +460,7 @@ Public Class UCblockCsereMadat
                     If Not DataGridView1.Rows(szamlo2).Cells(2).Value = "!NINCS CSERE!" Then
                         cserenev = DataGridView1.Rows(szamlo2).Cells(2).Value
                         Try
+                            blreferncia = Nothing
                             bejovb = acaddoc.HandleToObject(globHANDszuro(0, szamlo).ToString)
                             ' The new block takes the old block's insertion point, three scale
                             ' factors and rotation.
@@ -476,10 +478,11 @@ Public Class UCblockCsereMadat
                             ObjSetXData(blreferncia, eredebenTMP, BeleirandoADAT)
 
                             ' If any earlier step in this Try throws, the old block is not
-                            ' deleted, and a block inserted before the error stays in the drawing.
+                            ' deleted, and the block inserted before the error is deleted.
                             bejovb.Delete()
                             globvan = "IGEN"
                         Catch ex As Exception
+                            If blreferncia IsNot Nothing Then blreferncia.Delete()
                         End Try
 
                     End If

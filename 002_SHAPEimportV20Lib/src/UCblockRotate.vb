@@ -271,7 +271,7 @@ Public Class UCblockRotate
         objreader = New StreamReader(txtpath, System.Text.Encoding.GetEncoding("iso-8859-2"))            ' ÉK
         vez = 0
         sane = objreader.ReadLine()
-        For i = 1 To sane.Length()                                                                           ' oszlopszám 
+        For i = 1 To Len(sane)                                                                           ' oszlopszám 
             If Mid(sane, i, 1) = ";" Then
                 vez = vez + 1
             End If
@@ -286,11 +286,10 @@ Public Class UCblockRotate
                         For i = 0 To vez
                             txtdata1(i, k) = txtdata(i)
                         Next i
+                        ' Empty lines take no row.
+                        k = k + 1
                     End If
                 End If
-                ' k also advances on empty lines, so an empty line between filled ones leaves a
-                ' row of Nothing.
-                k = k + 1
                 sane = objreader.ReadLine()
             Loop
             objreader.Close()
@@ -373,7 +372,8 @@ Public Class UCblockRotate
         txtdata = adatokbeolvasaALTCSV(codebasestr1 & "blokk/" & datumfile)
         ' UBound without a dimension gives the last column index, so this is the row count.
         ' Example: 2 columns and 5 rows give Length 10, UBound 1, vez = 5.
-        vez = txtdata.Length / (UBound(txtdata) + 1)
+        ' An empty file gives no rows.
+        If txtdata IsNot Nothing Then vez = txtdata.Length / (UBound(txtdata) + 1)
 
 
         Try

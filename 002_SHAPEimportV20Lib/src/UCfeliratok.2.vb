@@ -327,7 +327,7 @@ Partial Public Class UCfeliratok
 
         acaddoc = AcadThisDrawing()
         Try
-            vo = objektumkivalasztasa()
+            vo = vonalkivalasztasa()
         Catch ex As Exception
             Exit Sub
         End Try

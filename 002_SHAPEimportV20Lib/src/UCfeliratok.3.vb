@@ -789,7 +789,8 @@ Partial Public Class UCfeliratok
 
                 End If
                 ' The end elevation is looked up separately. It reuses the angle, leader length,
-                ' height and layer name of the start elevation.
+                ' height and layer name of the start elevation, and makes that layer when the start
+                ' elevation made none.
                 M_szoveg = ""
                 M_szoveg_keres = "szakasz végmagassága (m)"
 
@@ -808,6 +809,7 @@ Partial Public Class UCfeliratok
                 ' The end elevation follows the same positive-value rule and the same two-decimal
                 ' format as the start elevation.
                 If M_szoveg <> "" And Val(M_szoveg) > 0 Then
+                    acaddoc.Layers.Add(layername)
                     M_szoveg = STringVesszo(Format(Val(STringVesszo(M_szoveg)), "###0.00"))
                     felirat_hossza = szoveghossza(M_szoveg, szoveg_magassaga)
                     If ComboBox4.SelectedIndex.ToString() = "1" Or ComboBox4.SelectedIndex.ToString() = "3" Then

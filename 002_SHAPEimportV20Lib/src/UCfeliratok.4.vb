@@ -550,9 +550,12 @@ Partial Public Class UCfeliratok
                         vertoda = 0
                         TEXT_OSZLOPOK_pont = New Double(0) {}
 
-                        ' All parts go into one flat x,y list with no part markers. For example,
-                        ' two closed 5-vertex rings give 20 doubles.
+                        ' All parts go into one flat x,y list. For example, two closed 5-vertex
+                        ' rings give 20 doubles. reszkezdet holds where each part starts in it,
+                        ' then the list's length.
+                        Dim reszkezdet(.Parts.Count) As Integer
                         For ktr As Integer = 1 To .Parts.Count
+                            reszkezdet(ktr - 1) = vertoda
                             Dim rbegins As Integer = .Parts.Item(ktr).Begins
                             Dim rends As Integer = .Parts.Item(ktr).Ends
 
@@ -567,17 +570,19 @@ Partial Public Class UCfeliratok
                             Next shz
 
                         Next ktr
+                        reszkezdet(.Parts.Count) = vertoda
 
 
                         ' TEXTKIIR slots: 0 kind, 1 vertices or label parts, 2 meta parts or block
-                        ' name, 3 label vertices, 4 layer, 5 field xdata, 6 meta xdata, 7 colour,
-                        ' 8 layer linetype, 9 object linetype.
+                        ' name, 3 label vertices or part starts, 4 layer, 5 field xdata, 6 meta
+                        ' xdata, 7 colour, 8 layer linetype, 9 object linetype.
                         If TMEZOALL = 2 Then
 
                             ReDim Preserve TEXTKIIR(9, polydb)
 
                             TEXTKIIR(0, polydb) = "POLY"
                             TEXTKIIR(1, polydb) = TEXT_OSZLOPOK_pont
+                            TEXTKIIR(3, polydb) = reszkezdet
                             TEXTKIIR(4, polydb) = TERULETREVAN
 
                             TEXTKIIR(7, polydb) = BLOKKNETT
@@ -773,30 +778,35 @@ Partial Public Class UCfeliratok
 
             If TEXTKIIR(0, sor) = "POLY" And TEXTKIIR(1, sor).length > 2 Then
                 If BFOLYOSO = "NEM" Then
+                    ' Each part of a line becomes its own polyline.
+                    Dim reszkezdet As Integer() = TEXTKIIR(3, sor)
+                    For resz As Integer = 0 To reszkezdet.Length - 2
+                        Dim reszpontok(reszkezdet(resz + 1) - reszkezdet(resz) - 1) As Double
+                        Array.Copy(TEXTKIIR(1, sor), reszkezdet(resz), reszpontok, 0, reszpontok.Length)
+                        Polytext = ThisDrawing.ModelSpace.AddLightWeightPolyline(reszpontok)
+                        Polytext.Layer = TEXTKIIR(4, sor)
+                        If CheckBox13.Checked Then
+                            If TEXTKIIR(9, sor) <> "BYLAYER" Then
+                                Try
+                                    Polytext.Linetype = TEXTKIIR(9, sor)
+                                Catch ex As Exception
 
-                    Polytext = ThisDrawing.ModelSpace.AddLightWeightPolyline(TEXTKIIR(1, sor))
-                    Polytext.Layer = TEXTKIIR(4, sor)
-                    If CheckBox13.Checked Then
-                        If TEXTKIIR(9, sor) <> "BYLAYER" Then
-                            Try
-                                Polytext.Linetype = TEXTKIIR(9, sor)
-                            Catch ex As Exception
-
-                            End Try
+                                End Try
+                            End If
                         End If
-                    End If
 
-                    xdatasz = TEXTKIIR(5, sor)
-                    For ss = 1 To XDATASEPARATORS.Length
-                        xdatasz = xdatasz.Replace(Mid(XDATASEPARATORS, ss, 1), "")
-                    Next ss
-                    ObjSetXData(Polytext, XADATNEV_T, xdatasz)
+                        xdatasz = TEXTKIIR(5, sor)
+                        For ss = 1 To XDATASEPARATORS.Length
+                            xdatasz = xdatasz.Replace(Mid(XDATASEPARATORS, ss, 1), "")
+                        Next ss
+                        ObjSetXData(Polytext, XADATNEV_T, xdatasz)
 
-                    xdatasz = TEXTKIIR(6, sor)
-                    For ss = 1 To XDATASEPARATORS.Length
-                        xdatasz = xdatasz.Replace(Mid(XDATASEPARATORS, ss, 1), "")
-                    Next ss
-                    ObjSetXData(Polytext, XADATNEV_VALASZT, xdatasz)
+                        xdatasz = TEXTKIIR(6, sor)
+                        For ss = 1 To XDATASEPARATORS.Length
+                            xdatasz = xdatasz.Replace(Mid(XDATASEPARATORS, ss, 1), "")
+                        Next ss
+                        ObjSetXData(Polytext, XADATNEV_VALASZT, xdatasz)
+                    Next
 
                 End If
 

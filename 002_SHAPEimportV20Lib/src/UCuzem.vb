@@ -681,24 +681,28 @@ Public Class UCuzem
 
                     i2 = 0
                     ReDim sohelyek(0)
-                    ' All parts are flattened into one x,y list, so a multi-part shape becomes one
-                    ' polyline joining the parts. Three vertices give sohelyek(0) to sohelyek(5).
+                    ' Each part of a line becomes its own polyline; a point takes its first vertex.
+                    ' Three vertices give sohelyek(0) to sohelyek(5).
                     For vp As Integer = 1 To .Parts.Count ' 1 to total # of parts
+                        If oszlop_db = 2 Then
+                            i2 = 0
+                            ReDim sohelyek(0)
+                        End If
                         For vonp As Integer = .Parts.Item(vp).Begins To .Parts.Item(vp).Ends Step 1 'count to the begin and the end of each part (verticies are incrimented by 1)
                             ReDim Preserve sohelyek(i2 + 1)
                             sohelyek(i2) = .Vertices.Item(vonp).X_Cord
                             sohelyek(i2 + 1) = .Vertices.Item(vonp).Y_Cord
                             i2 = i2 + 2
                         Next
+                        If oszlop_db = 2 Then ' ARC POLY EKOZ
+                            pontobj = DirectCast(acadDoc.ModelSpace.AddLightWeightPolyline(sohelyek), GcadLWPolyline)
+                            pontobj.Layer = FAD
+                            xDatMetaTomb = xdatamake(VAL1)
+                            Call ObjSetXData(pontobj, ek_t, xDatMetaTomb)
+                            xDatMetaTomb = xdatamake(VAL2)
+                            Call ObjSetXData(pontobj, ek_meta, xDatMetaTomb)
+                        End If
                     Next
-                    If oszlop_db = 2 Then ' ARC POLY EKOZ
-                        pontobj = DirectCast(acadDoc.ModelSpace.AddLightWeightPolyline(sohelyek), GcadLWPolyline)
-                        pontobj.Layer = FAD
-                        xDatMetaTomb = xdatamake(VAL1)
-                        Call ObjSetXData(pontobj, ek_t, xDatMetaTomb)
-                        xDatMetaTomb = xdatamake(VAL2)
-                        Call ObjSetXData(pontobj, ek_meta, xDatMetaTomb)
-                    End If
 
                     If oszlop_db = 3 Then ' ARC PONT EKOZ
                         Try
@@ -960,32 +964,35 @@ Public Class UCuzem
                             ' Colour is either exactly three comma-separated parts, each 0 to 255,
                             ' e.g. "255,0,0" for red, or a single colour index from 0 to 256. In
                             ' that index scheme 0 is ByBlock and 256 is ByLayer. Out-of-range
-                            ' values change nothing.
-                            If szin.Contains(",") Then
-                                vonallanctomb = szin.Split(","c)
-                                If vonallanctomb.length = 3 Then
-                                    Dim vr As Integer
-                                    Dim vg As Integer
-                                    Dim vb As Integer
-                                    vr = Convert.ToInt32(vonallanctomb(0))
-                                    vg = Convert.ToInt32(vonallanctomb(1))
-                                    vb = Convert.ToInt32(vonallanctomb(2))
+                            ' values and text that is no number change nothing.
+                            Try
+                                If szin.Contains(",") Then
+                                    vonallanctomb = szin.Split(","c)
+                                    If vonallanctomb.length = 3 Then
+                                        Dim vr As Integer
+                                        Dim vg As Integer
+                                        Dim vb As Integer
+                                        vr = Convert.ToInt32(vonallanctomb(0))
+                                        vg = Convert.ToInt32(vonallanctomb(1))
+                                        vb = Convert.ToInt32(vonallanctomb(2))
 
-                                    If vr >= 0 And vr <= 255 Then
-                                        If vg >= 0 And vg <= 255 Then
-                                            If vb >= 0 And vb <= 255 Then
-                                                acColor1.SetRGB(vr, vg, vb)
-                                                polyobj.TrueColor = acColor1
+                                        If vr >= 0 And vr <= 255 Then
+                                            If vg >= 0 And vg <= 255 Then
+                                                If vb >= 0 And vb <= 255 Then
+                                                    acColor1.SetRGB(vr, vg, vb)
+                                                    polyobj.TrueColor = acColor1
+                                                End If
                                             End If
                                         End If
                                     End If
+                                Else
+                                    If Convert.ToInt32(szin) >= 0 And Convert.ToInt32(szin) <= 256 Then
+                                        acColor1.ColorIndex = Convert.ToInt32(szin)
+                                        polyobj.TrueColor = acColor1
+                                    End If
                                 End If
-                            Else
-                                If Convert.ToInt32(szin) >= 0 And Convert.ToInt32(szin) <= 256 Then
-                                    acColor1.ColorIndex = Convert.ToInt32(szin)
-                                    polyobj.TrueColor = acColor1
-                                End If
-                            End If
+                            Catch ex As Exception
+                            End Try
 
 
                         End If

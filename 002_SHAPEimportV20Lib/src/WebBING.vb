@@ -108,6 +108,7 @@ Public Class WebBING
         MYSTRING = Me.TextBox1.Text.ToString & ";" & Me.TextBox2.Text
 
         SyteVik.SetValue("OptionsWEB", MYSTRING)
+        SyteVik.Close()
 
     End Sub
 
@@ -182,6 +183,9 @@ Public Class WebBING
         RasterfajlPATH = Me.LabelFOLDER.Text
 
         acaddoc = AcadThisDrawing()
+        ' AcadThisDrawing brought the CAD window to the front; the dialog must be on top for the
+        ' screen copy.
+        Me.Activate()
 
         'átviszi a láthatósrészt a képre
         Dim grap As System.Drawing.Graphics
@@ -196,8 +200,12 @@ Public Class WebBING
         gp.CopyFromScreen(CInt(Me.Location.X + Me.WebBrowserBING.Location.X + Val(Me.TextBox1.Text)),
                           CInt(Me.Location.Y + Me.WebBrowserBING.Location.Y + Val(Me.TextBox2.Text)),
                           0, 0, size)
+        gp.Dispose()
+        grap.Dispose()
 
+        Dim regikep = Me.PictureBox1.Image
         Me.PictureBox1.Image = bm
+        If regikep IsNot Nothing Then regikep.Dispose()
 
         Me.Button4.Enabled = False
 
@@ -213,6 +221,7 @@ Public Class WebBING
         RasterfajlPATH = Me.LabelFOLDER.Text
 
         acaddoc = AcadThisDrawing()
+        Me.Activate()
 
         'átviszi a láthatósrészt a képre
         Dim grap As System.Drawing.Graphics
@@ -226,15 +235,19 @@ Public Class WebBING
         gp.CopyFromScreen(CInt(Me.Location.X + Me.WebBrowserBING.Location.X + Val(Me.TextBox1.Text)),
                           CInt(Me.Location.Y + Me.WebBrowserBING.Location.Y + Val(Me.TextBox2.Text)),
                           0, 0, size)
+        gp.Dispose()
+        grap.Dispose()
 
+        Dim regikep = Me.PictureBox1.Image
         Me.PictureBox1.Image = bm
+        If regikep IsNot Nothing Then regikep.Dispose()
 
 
     End Sub
 
     Private Sub ButtonNYIL_B_Click(sender As Object, e As EventArgs) Handles ButtonNYIL_B.Click
-        ' Acts only while the offset is above zero; once it reaches 0 neither arrow changes it.
-        If Me.TextBox1.Text > 0 Then
+        ' The offset grows from zero up; the decreasing arrows stop at zero.
+        If Me.TextBox1.Text >= 0 Then
             Me.TextBox1.Text = Val(Me.TextBox1.Text) + 1
             raszterkep_megjelenit()
         End If
@@ -248,7 +261,7 @@ Public Class WebBING
     End Sub
 
     Private Sub ButtonNYIL_F_Click(sender As Object, e As EventArgs) Handles ButtonNYIL_F.Click
-        If Me.TextBox2.Text > 0 Then
+        If Me.TextBox2.Text >= 0 Then
             Me.TextBox2.Text = Val(Me.TextBox2.Text) + 1
             raszterkep_megjelenit()
         End If
@@ -282,6 +295,7 @@ Public Class WebBING
                 Me.TextBox1.Text = MYSPLIT(0).ToString
                 Me.TextBox2.Text = MYSPLIT(1).ToString
             End If
+            SyteVik.Close()
         Catch ex As Exception
 
 

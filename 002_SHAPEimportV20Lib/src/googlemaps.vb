@@ -438,24 +438,26 @@ Public Class googlemaps
     ''' for the file instead.
     ''' </summary>
     Private Sub bytesjpgNET(ByVal url As String, ByVal konyvtar As String, ByVal kepnev As String)
+        Dim myHttpWebResponse As WebResponse = Nothing
+        Dim WriteStream As FileStream = Nothing
         Try
 
             'Creating the HttpWebRequest.
             Dim myHttpWebRequest As HttpWebRequest = WebRequest.Create(url)
-            Dim myHttpWebResponse As WebResponse = myHttpWebRequest.GetResponse()
+            myHttpWebResponse = myHttpWebRequest.GetResponse()
             Dim receiveStream As Stream = myHttpWebResponse.GetResponseStream()
 
-            Const size As Integer = 1500000
             Dim bytesFromURL As Byte()
 
             Dim myBinaryReader As New BinaryReader(receiveStream)
 
-            ' ReadBytes returns at most 1 500 000 bytes. A longer response is cut at that length;
-            ' a shorter one is read to its end.
-            bytesFromURL = myBinaryReader.ReadBytes(size)
+            ' The whole response is read, however large.
+            Dim kep As New MemoryStream
+            myBinaryReader.BaseStream.CopyTo(kep)
+            bytesFromURL = kep.ToArray()
             myBinaryReader.Close()
 
-            Dim WriteStream As New FileStream(konyvtar & kepnev, FileMode.Create)
+            WriteStream = New FileStream(konyvtar & kepnev, FileMode.Create)
             Dim myBinaryWriter As New BinaryWriter(WriteStream)
             myBinaryWriter.Write(bytesFromURL)
             WriteStream.Close()
@@ -465,6 +467,9 @@ Public Class googlemaps
 
         Catch ex As Exception
 
+        Finally
+            If myHttpWebResponse IsNot Nothing Then myHttpWebResponse.Close()
+            If WriteStream IsNot Nothing Then WriteStream.Dispose()
         End Try
     End Sub
 
@@ -920,7 +925,7 @@ Public Class googlemaps
                 pl2.Delete()
 
                 ' tombillesz holds both coordinate lists: Coordinates1 in order from index 0, then
-                ' Coordinates2 with its vertex pairs reversed from index Coordinates2.length on.
+                ' Coordinates2 with its vertex pairs reversed from index Coordinates1.length on.
                 ' For example, offsets [a0, a1] and [b0, b1] give a0, a1, b1, b0.
                 hossz = Coordinates1.length + Coordinates2.length - 1
 
@@ -932,8 +937,8 @@ Public Class googlemaps
 
                 szamcu1 = 0
                 For i = Coordinates2.length - 1 To 0 Step -2
-                    tombillesz(szamcu1 + Coordinates2.length) = Coordinates2(i - 1)
-                    tombillesz(szamcu1 + Coordinates2.length + 1) = Coordinates2(i)
+                    tombillesz(szamcu1 + Coordinates1.length) = Coordinates2(i - 1)
+                    tombillesz(szamcu1 + Coordinates1.length + 1) = Coordinates2(i)
                     szamcu1 = szamcu1 + 2
                 Next
                 szamcu1 = 1

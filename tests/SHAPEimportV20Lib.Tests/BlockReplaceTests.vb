@@ -53,13 +53,24 @@ Public Class BlockReplaceTests
     End Sub
 
     <Fact>
-    Public Sub ADrawingWithoutKeysGivesTheMessage()
+    Public Sub ADrawingWithoutKeysGivesTheMessageAndASingleKeyIsListed()
         Dim drawing = NewDrawing()
         drawing.Blocks.Add(New Double() {0, 0, 0}, "AKNA")
-        Insert(drawing, "AKNA", "adat neve;akna;")
+        drawing.ModelSpace.InsertBlock(New Double() {0, 0, 0}, "AKNA", 1, 1, 1, 0)
 
         Run(Sub() ShowPalette(Of UCblockCsereMadat)("Blokk csere").Button1.PerformClick(), "ALL")
 
         Assert.Equal({"Nem tartalmaz e-közmű jelkulcsot a rajz !!!"}, Messages)
+
+        Insert(drawing, "AKNA", "adat neve;akna;")
+        Dim palette As UCblockCsereMadat = Nothing
+        Run(Sub()
+                palette = ShowPalette(Of UCblockCsereMadat)("Blokk csere")
+                palette.Button1.PerformClick()
+            End Sub, "ALL")
+
+        Assert.Empty(Messages)
+        Assert.Equal("akna", palette.DataGridView1.Rows(0).Cells(0).Value)
+        Assert.Equal("1", palette.DataGridView1.Rows(0).Cells(1).Value)
     End Sub
 End Class

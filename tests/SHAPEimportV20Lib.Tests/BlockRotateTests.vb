@@ -48,13 +48,21 @@ Public Class BlockRotateTests
         Pipe(drawing, Nothing, 0, 0, -10, 10)
         Dim valve = Block(drawing, "TOLOZAR", True)
         Dim other = Block(drawing, "EGYEB", True)
+        ' An empty line between the table's rows is passed over.
+        Dim table = New UCblockRotate().folderpath() & "blokk/blokkforgat.txt"
+        Dim shipped = IO.File.ReadAllText(table)
+        IO.File.WriteAllText(table, shipped.Replace(vbCrLf, vbCrLf & vbCrLf))
 
-        Run(Sub()
-                Dim palette = ShowPalette(Of UCblockRotate)("E-KÖZMŰ BLOKK FORGATÁS")
-                palette.TextBox10.Text = "10"
-                palette.CheckBox10.Checked = True
-                palette.Button1.PerformClick()
-            End Sub, "ALL")
+        Try
+            Run(Sub()
+                    Dim palette = ShowPalette(Of UCblockRotate)("E-KÖZMŰ BLOKK FORGATÁS")
+                    palette.TextBox10.Text = "10"
+                    palette.CheckBox10.Checked = True
+                    palette.Button1.PerformClick()
+                End Sub, "ALL")
+        Finally
+            IO.File.WriteAllText(table, shipped)
+        End Try
 
         ' The pipe runs at 135°, folded back to -45° so that blocks never stand upside down.
         Assert.Equal(45 * Degree, valve.Rotation, 9)

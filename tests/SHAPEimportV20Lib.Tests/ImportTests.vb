@@ -105,6 +105,36 @@ Public Class ImportTests
     End Sub
 
     <Fact>
+    Public Sub EachPartOfALineIsItsOwnPolylineAndAMatchedBlockStaysInEveryImporter()
+        Dim folder = NewFolder()
+        Dim twoParts = Factory.CreateMultiLineString({Factory.CreateLineString({New Coordinate(0, 0), New Coordinate(5, 0)}),
+            Factory.CreateLineString({New Coordinate(9, 9), New Coordinate(9, 20)})})
+        Shapefile.WriteAllFeatures({Record(twoParts, "ANYAG", "AC")}, Path.Combine(folder, "a_VE1.shp"))
+        Shapefile.WriteAllFeatures({Record(Factory.CreatePoint(New Coordinate(10, 20)), "TIPUS", "T", "TULAJ", "Állam")}, Path.Combine(folder, "b_VE2.shp"))
+        Dim parts = {New Double() {0, 0, 5, 0}, New Double() {9, 9, 9, 20}}
+        ' The SHAPE IMPORT palette, then the public importers of UC2 and UCuzem.
+        Dim importers As Action(Of String, String)() = {Nothing,
+            Sub(file, table) Call New UC2().ReadShapeEkozmu(file, table), Sub(file, table) Call New UCuzem().ReadShapeEkozmu(file, table)}
+
+        For Each importer In importers
+            Dim drawing = NewDrawing()
+            drawing.Blocks.Add(New Double() {0, 0, 0}, "TOLOZAR")
+            drawing.Blocks.Add(New Double() {0, 0, 0}, "AKNA")
+            If importer Is Nothing Then
+                Import(folder)
+            Else
+                Run(Sub()
+                        importer(Path.Combine(folder, "a_VE1.shp"), "VE1.csv")
+                        importer(Path.Combine(folder, "b_VE2.shp"), "VE2.csv")
+                    End Sub)
+            End If
+
+            Assert.Equal(parts, Entities(Of GcadLWPolyline)(drawing).Select(Function(p) p.Coordinates))
+            Assert.Equal("TOLOZAR", Assert.Single(Entities(Of GcadBlockReference)(drawing)).Name)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub LayersCsvRenamesColoursAndDeletesTheImportedLayers()
         Dim drawing = NewDrawing()
         Dim folder = NewFolder()

@@ -44,6 +44,8 @@ Public Class OperatorTests
                 palette.Button5.PerformClick()
                 palette.DataGridView1.Rows(2).Cells(0).Value = False
                 palette.DataGridView1.Rows(2).Cells(4).Value = "255,0,0"
+                ' A colour that is no number changes nothing.
+                palette.DataGridView1.Rows(1).Cells(4).Value = ""
                 palette.Button1.PerformClick()
             End Sub)
 
