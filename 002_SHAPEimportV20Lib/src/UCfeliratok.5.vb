@@ -429,6 +429,7 @@ Partial Public Class UCfeliratok
         mappa.Close()
         mappa = Reglocal.OpenSubKey("SOFTWARE\SyteVik", True)
         mappa.SetValue(kulcs, adat)
+        mappa.Close()
     End Sub
 
     Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
@@ -452,6 +453,7 @@ Partial Public Class UCfeliratok
         valtozo = valtozo & ComboBox7.SelectedIndex.ToString & ";" & CheckBox7.Checked.ToString & ";"
         valtozo = valtozo & CheckBox8.Checked.ToString & ";" & CheckBox9.Checked.ToString & ";" & CheckBox10.Checked.ToString & ";" & CheckBox11.Checked.ToString & ";" & CheckBox12.Checked.ToString & ";"
         mappa.SetValue("Options", valtozo)
+        mappa.Close()
         MsgBox("Beállítások elmentve !!!")
     End Sub
 

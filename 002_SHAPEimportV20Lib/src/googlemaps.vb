@@ -900,13 +900,15 @@ Public Class googlemaps
 
 
         ' The polyline's layer is unlocked first, since objects on a locked layer cannot be
-        ' modified.
+        ' modified; such layers are locked again at the end.
+        Dim feloldott As New List(Of GcadVbaLib.GcadLayer)
         For Each pl In kivhalm1
             For laycott = 0 To rlayers.Length - 1
                 layeri = rlayers(laycott)
                 If pl.Layer = layeri.Name Then
                     If layeri.Lock = True Then
                         layeri.Lock = False
+                        feloldott.Add(layeri)
                     End If
                 End If
             Next
@@ -917,11 +919,19 @@ Public Class googlemaps
                 elm = pl.Offset(-1 * (vedoszel / 2))
                 pl1 = elm(0)
                 Coordinates1 = pl1.Coordinates
+                Dim domborulat1(Coordinates1.length \ 2 - 1) As Double
+                For i = 0 To UBound(domborulat1)
+                    domborulat1(i) = pl1.GetBulge(i)
+                Next
                 pl1.Delete()
 
                 elm = pl.Offset(1 * (vedoszel / 2))
                 pl2 = elm(0)
                 Coordinates2 = pl2.Coordinates
+                Dim domborulat2(Coordinates2.length \ 2 - 1) As Double
+                For i = 0 To UBound(domborulat2)
+                    domborulat2(i) = pl2.GetBulge(i)
+                Next
                 pl2.Delete()
 
                 ' tombillesz holds both coordinate lists: Coordinates1 in order from index 0, then
@@ -956,6 +966,17 @@ tov:
 
                 pl.Coordinates = pointTombi_veg
                 pl.Closed = True
+                ' The first side keeps its arcs; the second runs backwards, so each of its bulges
+                ' goes to the mirrored segment with its sign turned. The two ends are straight.
+                For i = 0 To pointTombi_veg.Length \ 2 - 1
+                    pl.SetBulge(i, 0)
+                Next
+                For i = 0 To UBound(domborulat1) - 1
+                    pl.SetBulge(i, domborulat1(i))
+                Next
+                For i = 0 To UBound(domborulat2) - 1
+                    pl.SetBulge(UBound(domborulat1) + 1 + i, -domborulat2(UBound(domborulat2) - 1 - i))
+                Next
 
 
             Catch ex As Exception
@@ -992,6 +1013,9 @@ tov:
             Next
             Riport.Show()
         End If
+        For Each layeri In feloldott
+            layeri.Lock = True
+        Next
 
 
     End Sub
@@ -1073,7 +1097,7 @@ tov:
         Dim dumy(2) As Double
         Dim dumz(2) As Double
         Dim hossz As Double
-        Dim irany As Integer
+        Dim irany As Double
 
         Dim hat As Double
         Dim iranyancs As String
@@ -1141,9 +1165,9 @@ tov:
                     If hossz <= hat + (PI / 2) And hossz >= hat Then spac = 1
                 End If
 
-                ' irany is an Integer, so the running signed length is rounded to whole units at
-                ' every step. For example, with hat = 0, a 10-unit westward segment and a 4-unit
-                ' eastward one give −10 + 4 = −6, and the polyline is reversed.
+                ' irany is the running signed length. For example, with hat = 0, a 10-unit westward
+                ' segment and a 4-unit eastward one give −10 + 4 = −6, and the polyline is
+                ' reversed.
                 irany = irany + (spac * li1.Length)
                 li1.Delete()
 
@@ -1162,7 +1186,16 @@ tov:
                     tombszam(szamcu1 + 1) = Coordinates1(rt)
                     szamcu1 = szamcu1 + 2
                 Next
+                ' Each segment's bulge goes with it, its sign turned: of n vertices, the new segment
+                ' k is the old segment n - 2 - k, and a closing segment stays the closing one.
+                Dim domborulat(Coordinates1.length \ 2 - 1) As Double
+                For rt = 0 To UBound(domborulat)
+                    domborulat(rt) = pl.GetBulge(rt)
+                Next
                 pl.Coordinates = tombszam
+                For rt = 0 To UBound(domborulat)
+                    pl.SetBulge(rt, -domborulat((2 * UBound(domborulat) - rt) Mod (UBound(domborulat) + 1)))
+                Next
                 ObjSetXData(pl, "VLANC", "1", pl)
             End If
 

@@ -299,6 +299,7 @@ Public Class googlemapsWEB
             bingform.WebBrowserBING.Navigate("https://www.mapviewer.example/")
 
             bingform.ShowDialog()
+            bingform.Dispose()
         Catch ex As Exception
             ' Any exception from the prompts, the conversion or the dialog ends up here.
             MsgBox("Nincs internet kapcsolat vagy a Windows blokkolja a hozzáférést a BING szerverhez !!!")

@@ -370,6 +370,24 @@ Namespace GcadVbaLib
     Public Class GcadLWPolyline
         Inherits GcadPolylineBase
         Public Property Elevation As Double
+        ' Kept and copied, but not drawn: the stand-in's segments stay straight.
+        Private bulges As New Dictionary(Of Integer, Double)
+
+        ''' <summary>The bulge of the segment that starts at the vertex (0: straight).</summary>
+        Public Function GetBulge(Index As Integer) As Double
+            Dim bulge As Double
+            bulges.TryGetValue(Index, bulge)
+            Return bulge
+        End Function
+
+        Public Sub SetBulge(Index As Integer, bulge As Double)
+            bulges(Index) = bulge
+        End Sub
+
+        Protected Overrides Sub CopyGeometry()
+            MyBase.CopyGeometry()
+            bulges = New Dictionary(Of Integer, Double)(bulges)
+        End Sub
 
         Public Overrides ReadOnly Property ObjectName As String
             Get
