@@ -60,7 +60,7 @@ namespace BingImageImport.My
             internal new Type GetType() => typeof(MyForms);
 
             [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
-            public override string ToString() => Convert.ToString(base.ToString());
+            public override string ToString() => base.ToString();
             [global::System.ThreadStatic()]
             private static Hashtable m_FormBeingCreated;
 

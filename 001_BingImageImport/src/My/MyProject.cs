@@ -25,7 +25,7 @@ namespace BingImageImport.My
 
             [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
             [global::System.Diagnostics.DebuggerHidden()]
-            public override string ToString() => Convert.ToString(base.ToString());
+            public override string ToString() => base.ToString();
 
             [global::System.ComponentModel.EditorBrowsable(global::System.ComponentModel.EditorBrowsableState.Never)]
             [global::System.Diagnostics.DebuggerHidden()]
