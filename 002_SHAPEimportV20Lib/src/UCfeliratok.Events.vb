@@ -232,146 +232,144 @@ Partial Public Class UCfeliratok
         ComboBox6.SelectedIndex = 0
         ComboBox7.SelectedIndex = 2
         CheckBox8.Checked = True
-        If True Then
-            Try
+        Try
 
 
-                'beállítások betöltése
-                Dim Key As String
-                Dim optionok As String
-                Dim valtozo
-                Dim Reglocal As RegistryKey = Registry.CurrentUser
-                Dim mappa As RegistryKey
-                ' If the key does not exist, mappa is Nothing and the loop throws; the Catch then
-                ' leaves the defaults as they are.
-                mappa = Reglocal.OpenSubKey("SOFTWARE\SyteVik", True)
+            'beállítások betöltése
+            Dim Key As String
+            Dim optionok As String
+            Dim valtozo
+            Dim Reglocal As RegistryKey = Registry.CurrentUser
+            Dim mappa As RegistryKey
+            ' If the key does not exist, mappa is Nothing and the loop throws; the Catch then
+            ' leaves the defaults as they are.
+            mappa = Reglocal.OpenSubKey("SOFTWARE\SyteVik", True)
 
 
-                ' beállítások
-                optionok = ""
-                For Each Key In mappa.GetValueNames()
-                    If Key = "Options" Then
-                        optionok = mappa.GetValue(Key)
-                    End If
-                    If Key = "folder" Then
-                        TextBox19.Text = mappa.GetValue(Key)
-                    End If
-
-
-                Next
-                If optionok <> "" Then
-                    ' The Options string holds 37 fields, indices 0-36, written by
-                    ' Button1_Click_1. Each of the six panels takes five: checkbox, three text
-                    ' boxes, combo. Then come ComboBox7 and CheckBox7..12. Both places must keep
-                    ' the same order. A ";" typed into a text box shifts every later field. The
-                    ' trailing ";" adds an empty 38th element that is ignored.
-                    valtozo = optionok.Split(";")
-
-
-                    If valtozo(0) = "True" Then
-                        ' Setting Checked raises CheckedChanged, which also enables or disables
-                        ' the matching panel.
-                        CheckBox1.Checked = True
-                    Else
-                        CheckBox1.Checked = False
-                    End If
-                    TextBox3.Text = valtozo(1)
-                    TextBox1.Text = valtozo(2)
-                    TextBox2.Text = valtozo(3)
-                    ' Val gives 0 for non-numeric text. An index outside the list throws and ends
-                    ' loading; fields already set are kept.
-                    ComboBox1.SelectedIndex = Int(Val(valtozo(4)))
-
-                    If valtozo(5) = "True" Then
-                        CheckBox2.Checked = True
-                    Else
-                        CheckBox2.Checked = False
-                    End If
-                    TextBox4.Text = valtozo(6)
-                    TextBox6.Text = valtozo(7)
-                    TextBox5.Text = valtozo(8)
-                    ComboBox2.SelectedIndex = Int(Val(valtozo(9)))
-
-                    If valtozo(10) = "True" Then
-                        CheckBox3.Checked = True
-                    Else
-                        CheckBox3.Checked = False
-                    End If
-                    TextBox7.Text = valtozo(11)
-                    TextBox9.Text = valtozo(12)
-                    TextBox8.Text = valtozo(13)
-                    ComboBox3.SelectedIndex = Int(Val(valtozo(14)))
-
-                    If valtozo(15) = "True" Then
-                        CheckBox4.Checked = True
-                    Else
-                        CheckBox4.Checked = False
-                    End If
-                    TextBox10.Text = valtozo(16)
-                    TextBox12.Text = valtozo(17)
-                    TextBox11.Text = valtozo(18)
-                    ComboBox4.SelectedIndex = Int(Val(valtozo(19)))
-
-                    If valtozo(20) = "True" Then
-                        CheckBox5.Checked = True
-                    Else
-                        CheckBox5.Checked = False
-                    End If
-                    TextBox13.Text = valtozo(21)
-                    TextBox15.Text = valtozo(22)
-                    TextBox14.Text = valtozo(23)
-                    ComboBox5.SelectedIndex = Int(Val(valtozo(24)))
-
-                    If valtozo(25) = "True" Then
-                        CheckBox6.Checked = True
-                    Else
-                        CheckBox6.Checked = False
-                    End If
-                    TextBox16.Text = valtozo(26)
-                    TextBox18.Text = valtozo(27)
-                    TextBox17.Text = valtozo(28)
-                    ComboBox6.SelectedIndex = Int(Val(valtozo(29)))
-                    ComboBox7.SelectedIndex = Int(Val(valtozo(30)))
-
-                    If valtozo(31) = "True" Then
-                        CheckBox7.Checked = True
-                    Else
-                        CheckBox7.Checked = False
-                    End If
-                    If valtozo(32) = "True" Then
-                        CheckBox8.Checked = True
-                    Else
-                        CheckBox8.Checked = False
-                    End If
-                    If valtozo(33) = "True" Then
-                        CheckBox9.Checked = True
-                    Else
-                        CheckBox9.Checked = False
-                    End If
-                    ' CheckBox10 is loaded after CheckBox7, so a saved True here unticks CheckBox7
-                    ' through its handler.
-                    If valtozo(34) = "True" Then
-                        CheckBox10.Checked = True
-                    Else
-                        CheckBox10.Checked = False
-                    End If
-                    If valtozo(35) = "True" Then
-                        CheckBox11.Checked = True
-                    Else
-                        CheckBox11.Checked = False
-                    End If
-                    If valtozo(36) = "True" Then
-                        CheckBox12.Checked = True
-                    Else
-                        CheckBox12.Checked = False
-                    End If
-
+            ' beállítások
+            optionok = ""
+            For Each Key In mappa.GetValueNames()
+                If Key = "Options" Then
+                    optionok = mappa.GetValue(Key)
                 End If
-                mappa.Close()
-            Catch ex As Exception
+                If Key = "folder" Then
+                    TextBox19.Text = mappa.GetValue(Key)
+                End If
 
-            End Try
-        End If
+
+            Next
+            If optionok <> "" Then
+                ' The Options string holds 37 fields, indices 0-36, written by
+                ' Button1_Click_1. Each of the six panels takes five: checkbox, three text
+                ' boxes, combo. Then come ComboBox7 and CheckBox7..12. Both places must keep
+                ' the same order. A ";" typed into a text box shifts every later field. The
+                ' trailing ";" adds an empty 38th element that is ignored.
+                valtozo = optionok.Split(";")
+
+
+                If valtozo(0) = "True" Then
+                    ' Setting Checked raises CheckedChanged, which also enables or disables
+                    ' the matching panel.
+                    CheckBox1.Checked = True
+                Else
+                    CheckBox1.Checked = False
+                End If
+                TextBox3.Text = valtozo(1)
+                TextBox1.Text = valtozo(2)
+                TextBox2.Text = valtozo(3)
+                ' Val gives 0 for non-numeric text. An index outside the list throws and ends
+                ' loading; fields already set are kept.
+                ComboBox1.SelectedIndex = Int(Val(valtozo(4)))
+
+                If valtozo(5) = "True" Then
+                    CheckBox2.Checked = True
+                Else
+                    CheckBox2.Checked = False
+                End If
+                TextBox4.Text = valtozo(6)
+                TextBox6.Text = valtozo(7)
+                TextBox5.Text = valtozo(8)
+                ComboBox2.SelectedIndex = Int(Val(valtozo(9)))
+
+                If valtozo(10) = "True" Then
+                    CheckBox3.Checked = True
+                Else
+                    CheckBox3.Checked = False
+                End If
+                TextBox7.Text = valtozo(11)
+                TextBox9.Text = valtozo(12)
+                TextBox8.Text = valtozo(13)
+                ComboBox3.SelectedIndex = Int(Val(valtozo(14)))
+
+                If valtozo(15) = "True" Then
+                    CheckBox4.Checked = True
+                Else
+                    CheckBox4.Checked = False
+                End If
+                TextBox10.Text = valtozo(16)
+                TextBox12.Text = valtozo(17)
+                TextBox11.Text = valtozo(18)
+                ComboBox4.SelectedIndex = Int(Val(valtozo(19)))
+
+                If valtozo(20) = "True" Then
+                    CheckBox5.Checked = True
+                Else
+                    CheckBox5.Checked = False
+                End If
+                TextBox13.Text = valtozo(21)
+                TextBox15.Text = valtozo(22)
+                TextBox14.Text = valtozo(23)
+                ComboBox5.SelectedIndex = Int(Val(valtozo(24)))
+
+                If valtozo(25) = "True" Then
+                    CheckBox6.Checked = True
+                Else
+                    CheckBox6.Checked = False
+                End If
+                TextBox16.Text = valtozo(26)
+                TextBox18.Text = valtozo(27)
+                TextBox17.Text = valtozo(28)
+                ComboBox6.SelectedIndex = Int(Val(valtozo(29)))
+                ComboBox7.SelectedIndex = Int(Val(valtozo(30)))
+
+                If valtozo(31) = "True" Then
+                    CheckBox7.Checked = True
+                Else
+                    CheckBox7.Checked = False
+                End If
+                If valtozo(32) = "True" Then
+                    CheckBox8.Checked = True
+                Else
+                    CheckBox8.Checked = False
+                End If
+                If valtozo(33) = "True" Then
+                    CheckBox9.Checked = True
+                Else
+                    CheckBox9.Checked = False
+                End If
+                ' CheckBox10 is loaded after CheckBox7, so a saved True here unticks CheckBox7
+                ' through its handler.
+                If valtozo(34) = "True" Then
+                    CheckBox10.Checked = True
+                Else
+                    CheckBox10.Checked = False
+                End If
+                If valtozo(35) = "True" Then
+                    CheckBox11.Checked = True
+                Else
+                    CheckBox11.Checked = False
+                End If
+                If valtozo(36) = "True" Then
+                    CheckBox12.Checked = True
+                Else
+                    CheckBox12.Checked = False
+                End If
+
+            End If
+            mappa.Close()
+        Catch ex As Exception
+
+        End Try
     End Sub
     Private Sub CheckBox2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox2.CheckedChanged
         If CheckBox2.Checked = True Then

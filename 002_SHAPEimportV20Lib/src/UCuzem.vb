@@ -695,7 +695,7 @@ Public Class UCuzem
                             i2 = i2 + 2
                         Next
                         If oszlop_db = 2 Then ' ARC POLY EKOZ
-                            pontobj = DirectCast(acadDoc.ModelSpace.AddLightWeightPolyline(sohelyek), GcadLWPolyline)
+                            pontobj = acadDoc.ModelSpace.AddLightWeightPolyline(sohelyek)
                             pontobj.Layer = FAD
                             xDatMetaTomb = xdatamake(VAL1)
                             Call ObjSetXData(pontobj, ek_t, xDatMetaTomb)

@@ -717,12 +717,12 @@ Public Class googlemaps
                 raszterVAKCI = PalyaAdat.ModelSpace.AddRaster(konyvtar & tar & "_" & filenev & ".png", insPtRaster, p, 0.0)
                 ' Command script: _L selects the last created object (the new raster), the empty
                 ' Enter ends the selection, and _BACK sends it behind the rest of the drawing.
-                rtOrder2 = "_DRAWORDER" & Chr(13) & "_L" & Chr(13) & Chr(13) & "_BACK" & Chr(13)
+                rtOrder2 = "_DRAWORDER" & vbCr & "_L" & vbCr & vbCr & "_BACK" & vbCr
                 PalyaAdat.Application.ActiveDocument.SendCommand(rtOrder2)
 
             Else
-                MsgBox("Lehetséges hibák:" & Chr(13) & Chr(10) & "1. Könyvtár névben üres karakter van  !!!" & Chr(13) & Chr(10) & "2. A Windows tűzfal vagy az AutoCAD blokkolja a képletöltést !!!")
-                MsgBox("Lehetséges megoldások:" & Chr(13) & Chr(10) & "1. Másolja a rajzot a C:\TESZT könyvtárba és futtassa újra a parancsot !!!" & Chr(13) & Chr(10) & "2. Írja be a parancssorba: SpShBingImageWeb (itt, ha megjelenik az ablak kérem nézze meg a súgót, súgó ikon jobb felső sarok.")
+                MsgBox("Lehetséges hibák:" & vbCrLf & "1. Könyvtár névben üres karakter van  !!!" & vbCrLf & "2. A Windows tűzfal vagy az AutoCAD blokkolja a képletöltést !!!")
+                MsgBox("Lehetséges megoldások:" & vbCrLf & "1. Másolja a rajzot a C:\TESZT könyvtárba és futtassa újra a parancsot !!!" & vbCrLf & "2. Írja be a parancssorba: SpShBingImageWeb (itt, ha megjelenik az ablak kérem nézze meg a súgót, súgó ikon jobb felső sarok.")
             End If
 
         Catch ex As Exception
